@@ -169,11 +169,13 @@ Module ModScheduleJob
                 ' minute.
                 If .intMinute = intNowTimeM Then
 
+                    ' The save clears a fixed-date slot, so its job is kept here first.
+                    Dim strJob As String = .strJob
                     DoSaveScheduleJobInf_AfterDone(i)
 
-                    strMSG = "EVENT:SCHEDJOB:EXECJOB:" & .strJob
+                    strMSG = "EVENT:SCHEDJOB:EXECJOB:" & strJob
                     KSPWrite_Master_Log(G_MyLOGLevelNow, strMSG)
-                    DoExecScheduleJob(.strJob)
+                    DoExecScheduleJob(strJob)
 
                 End If
 
