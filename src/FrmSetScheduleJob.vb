@@ -144,7 +144,8 @@ Public Class FrmSetScheduleJob
     End Sub
 
     Private Sub cmbNo_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbNo.SelectedIndexChanged
-
+        ' Under Mono a drop-down list raises no TextChanged when another slot is chosen.
+        DoDispJobInf(cmbNo.SelectedIndex + 1)
     End Sub
 
     Private Sub DoDispJobInf(ByVal intJobNo As Integer)
