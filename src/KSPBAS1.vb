@@ -77,8 +77,9 @@ Module KSPBAS1
         If Not System.IO.File.Exists(strFileName) Then Return strDefault
 
         For Each strLine As String In System.IO.File.ReadAllLines(strFileName, KSPFileCode())
-            If KSPIniSection(strLine) IsNot Nothing Then
-                strSect = KSPIniSection(strLine)
+            Dim strName As String = KSPIniSection(strLine)
+            If strName IsNot Nothing Then
+                strSect = strName
             ElseIf String.Compare(strSect, strSection, True) = 0 And KSPIniIsKey(strLine, strKey) Then
                 Return strLine.Substring(strLine.IndexOf("=") + 1).Trim
             End If
@@ -100,8 +101,9 @@ Module KSPBAS1
         If System.IO.File.Exists(strFileName) Then lstLines.AddRange(System.IO.File.ReadAllLines(strFileName, KSPFileCode()))
 
         For i As Integer = 0 To lstLines.Count - 1
-            If KSPIniSection(lstLines(i)) IsNot Nothing Then
-                strSect = KSPIniSection(lstLines(i))
+            Dim strName As String = KSPIniSection(lstLines(i))
+            If strName IsNot Nothing Then
+                strSect = strName
                 If String.Compare(strSect, strSection, True) = 0 Then intEnd = i + 1
             ElseIf String.Compare(strSect, strSection, True) = 0 Then
                 If KSPIniIsKey(lstLines(i), strKey) Then
