@@ -393,29 +393,29 @@ Public Class FrmSetScheduleJob
         End If
         Loc_ScheduleJob.intNo = Loc_No
 
-        ' Only years 0 to 1999 are rejected, so the -1 "any" marker passes.
-        If Loc_ScheduleJob.intYYYY < 2000 And Loc_ScheduleJob.intYYYY >= 0 Then
+        ' Years under 2000 are rejected, except the -1 "any" marker.
+        If Loc_ScheduleJob.intYYYY < 2000 And Loc_ScheduleJob.intYYYY <> -1 Then
             DoInpErrMsg()
             txtDateY.Focus()
             Exit Function
         End If
-        ' Only upper bounds are checked here so that the -1 "any" marker is accepted.
-        If Loc_ScheduleJob.intMM > 12 Then
+        ' Below each range only the -1 "any" marker is accepted.
+        If Loc_ScheduleJob.intMM > 12 Or (Loc_ScheduleJob.intMM < 1 And Loc_ScheduleJob.intMM <> -1) Then
             DoInpErrMsg()
             txtDateM.Focus()
             Exit Function
         End If
-        If Loc_ScheduleJob.intDD > 31 Then
+        If Loc_ScheduleJob.intDD > 31 Or (Loc_ScheduleJob.intDD < 1 And Loc_ScheduleJob.intDD <> -1) Then
             DoInpErrMsg()
             txtDateD.Focus()
             Exit Function
         End If
-        If Loc_ScheduleJob.intHour > 23 Then
+        If Loc_ScheduleJob.intHour > 23 Or Loc_ScheduleJob.intHour < -1 Then
             DoInpErrMsg()
             txtTimeH.Focus()
             Exit Function
         End If
-        If Loc_ScheduleJob.intMinute > 59 Then
+        If Loc_ScheduleJob.intMinute > 59 Or Loc_ScheduleJob.intMinute < 0 Then
             DoInpErrMsg()
             txtTimeM.Focus()
             Exit Function
