@@ -32,8 +32,8 @@ Module ModProcess
     End Sub
     'sProcName ... Full path program name
     Public Sub DoExecProc4(ByVal sProcName As String)
-        ' Does not wait for the program. Any start failure is swallowed, so a missing job file
-        ' raises no error here.
+        ' Does not wait for the program. A start failure, such as a missing job file, raises no
+        ' error here but is written to the log.
         Try
             Dim p As System.Diagnostics.Process
             Dim psi As New System.Diagnostics.ProcessStartInfo()
@@ -44,6 +44,7 @@ Module ModProcess
             'アプリケーションを実行する
             p = System.Diagnostics.Process.Start(psi)
         Catch ex As Exception
+            KSPWrite_Master_Log(G_MyLOGLevelNow, "ERROR:EXECPROC:" & sProcName & ":" & ex.Message)
         End Try
     End Sub
 
