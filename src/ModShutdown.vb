@@ -140,6 +140,7 @@ Module ModShutdown
         p2.CreateNoWindow = True
         'ProcessStartInfoオブジェクトを指定して、Processを開始する
         p = System.Diagnostics.Process.Start(p2)
+        p.Dispose()
 
     End Sub
 End Module
