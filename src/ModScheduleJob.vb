@@ -74,11 +74,11 @@ Module ModScheduleJob
     ''' Number of valid slots. It is recomputed after every read or save.
     ''' </summary>
     Public G_ScheduleJobCnt As Integer = 0
-    Private sKey1 As String = "DATE"
-    Private sKey2 As String = "TIME"
-    Private sKey3 As String = "JOB"
-    Private sKey4 As String = "DONEDATE"
-    Private sKey5 As String = "DONETIME"
+    Private sKeyDate As String = "DATE"
+    Private sKeyTime As String = "TIME"
+    Private sKeyJob As String = "JOB"
+    Private sKeyDoneDate As String = "DONEDATE"
+    Private sKeyDoneTime As String = "DONETIME"
     Public G_SchedpROC(GC_SCHEDULEJOBMAX) As System.Diagnostics.Process
 
     Public Sub DoInitScheduleJob()
@@ -221,17 +221,17 @@ Module ModScheduleJob
             With G_ScheduleJob(i)
                 sSection = "SCHEDULEJOB" & i.ToString("00")
 
-                sYYYYMMDD = KSPDoGetIniString(sSection, sKey1, "", sFileName)
+                sYYYYMMDD = KSPDoGetIniString(sSection, sKeyDate, "", sFileName)
                 DoGetYYYYMMDD_fromStr(G_ScheduleJob(i), sYYYYMMDD)
 
-                sHHMM = KSPDoGetIniString(sSection, sKey2, "", sFileName)
+                sHHMM = KSPDoGetIniString(sSection, sKeyTime, "", sFileName)
                 DoGetHHMM_fromStr(G_ScheduleJob(i), sHHMM)
 
-                .strJob = KSPDoGetIniString(sSection, sKey3, "", sFileName)
+                .strJob = KSPDoGetIniString(sSection, sKeyJob, "", sFileName)
                 ' A missing DONEDATE or DONETIME reads as an empty string, not the
                 ' "00000000"/"0000" from DoClear.
-                .strDoneDate = KSPDoGetIniString(sSection, sKey4, "", sFileName)
-                .strDoneTime = KSPDoGetIniString(sSection, sKey5, "", sFileName)
+                .strDoneDate = KSPDoGetIniString(sSection, sKeyDoneDate, "", sFileName)
+                .strDoneTime = KSPDoGetIniString(sSection, sKeyDoneTime, "", sFileName)
 
             End With
         Next
@@ -255,15 +255,15 @@ Module ModScheduleJob
             sYYYYMMDD = DoMakeScheduleDate4Disp(.intYYYY, .intMM, .intDD)
             sHHMM = DoMakeScheduleTime4Disp(.intHour, .intMinute)
 
-            KSPDoSetIniString(sSection, sKey1, sYYYYMMDD, sFileName)
-            KSPDoSetIniString(sSection, sKey2, sHHMM, sFileName)
-            KSPDoSetIniString(sSection, sKey3, .strJob, sFileName)
+            KSPDoSetIniString(sSection, sKeyDate, sYYYYMMDD, sFileName)
+            KSPDoSetIniString(sSection, sKeyTime, sHHMM, sFileName)
+            KSPDoSetIniString(sSection, sKeyJob, .strJob, sFileName)
 
             '-- initial
             .strDoneDate = "00000000"
-            KSPDoSetIniString(sSection, sKey4, .strDoneDate, sFileName)
+            KSPDoSetIniString(sSection, sKeyDoneDate, .strDoneDate, sFileName)
             .strDoneTime = "0000"
-            KSPDoSetIniString(sSection, sKey5, .strDoneTime, sFileName)
+            KSPDoSetIniString(sSection, sKeyDoneTime, .strDoneTime, sFileName)
 
         End With
 
@@ -290,8 +290,8 @@ Module ModScheduleJob
             .strDoneDate = sYMDHM.Substring(0, 8)
             .strDoneTime = sYMDHM.Substring(8, 4)
 
-            KSPDoSetIniString(sSection, sKey4, .strDoneDate, sFileName)
-            KSPDoSetIniString(sSection, sKey5, .strDoneTime, sFileName)
+            KSPDoSetIniString(sSection, sKeyDoneDate, .strDoneDate, sFileName)
+            KSPDoSetIniString(sSection, sKeyDoneTime, .strDoneTime, sFileName)
             ' A fixed-date job is cleared in memory only after it runs. The file keeps its DATE,
             ' TIME and JOB with the new done stamp.
             If .IsAnyDate() Then
