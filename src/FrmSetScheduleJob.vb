@@ -187,7 +187,7 @@ Public Class FrmSetScheduleJob
 
     End Sub
 
-    Private Sub ComboBox1_DragDrop(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles cmbJob.DragDrop
+    Private Sub cmbJob_DragDrop(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles cmbJob.DragDrop
         Dim files() As String
         '(2)ドロップされたファイル名を取得
         files = CType(e.Data.GetData(DataFormats.FileDrop, False), String())
@@ -197,7 +197,7 @@ Public Class FrmSetScheduleJob
         End If
     End Sub
 
-    Private Sub ComboBox1_DragEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles cmbJob.DragEnter
+    Private Sub cmbJob_DragEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles cmbJob.DragEnter
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
             'ファイルがドラッグされている場合
             e.Effect = DragDropEffects.Copy
