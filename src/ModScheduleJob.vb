@@ -79,7 +79,7 @@ Module ModScheduleJob
     Private sKeyJob As String = "JOB"
     Private sKeyDoneDate As String = "DONEDATE"
     Private sKeyDoneTime As String = "DONETIME"
-    Public G_SchedpROC(GC_SCHEDULEJOBMAX) As System.Diagnostics.Process
+    Public G_SchedProc(GC_SCHEDULEJOBMAX) As System.Diagnostics.Process
 
     Public Sub DoInitScheduleJob()
 
