@@ -27,7 +27,7 @@ Public Class FrmSetScheduleJob
         '-------
         cmbNo.Items.Clear()
         ' Slots are shown as "01" to "05", so a combo index is always the slot number minus 1.
-        For Wk_Cnt = 1 To 5
+        For Wk_Cnt = 1 To GC_SCHEDULEJOBMAX
             cmbNo.Items.Add(Wk_Cnt.ToString("00"))
         Next Wk_Cnt
 
@@ -97,7 +97,7 @@ Public Class FrmSetScheduleJob
 
         DataGridView1.Rows.Clear()
 
-        For Wk_No = 1 To 5
+        For Wk_No = 1 To GC_SCHEDULEJOBMAX
 
             DataGridView1.Rows.Add()
             Wk_Row = DataGridView1.Rows.Count - 1
@@ -151,7 +151,7 @@ Public Class FrmSetScheduleJob
     Private Sub DoDispJobInf(ByVal intJobNo As Integer)
         ' The guard is needed because SelectedIndex is -1 while the items are cleared, which makes
         ' intJobNo 0.
-        If intJobNo < 1 Or intJobNo > 5 Then Exit Sub
+        If intJobNo < 1 Or intJobNo > GC_SCHEDULEJOBMAX Then Exit Sub
 
         With G_ScheduleJob(intJobNo)
             '---------------
@@ -386,7 +386,7 @@ Public Class FrmSetScheduleJob
 
         DoCheckInput2 = -1
 
-        If Loc_No < 1 Or Loc_No > 5 Then
+        If Loc_No < 1 Or Loc_No > GC_SCHEDULEJOBMAX Then
             DoInpErrMsg()
             cmbNo.Focus()
             Exit Function

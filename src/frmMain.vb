@@ -64,7 +64,7 @@ Public Class frmMain
         Dim ii As Integer
         ' Schedule Dataを表示
 
-        For ii = 1 To 5
+        For ii = 1 To ModScheduleJob.GC_SCHEDULEJOBMAX
             With ModScheduleJob.G_ScheduleJob(ii)
                 If .IsValidData() = False Then
 
