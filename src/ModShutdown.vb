@@ -112,12 +112,12 @@ Module ModShutdown
     Public Sub DoShutdownForce()
         Call AdjustToken()
         ' With EWX_FORCE, running applications are closed without being asked to save.
-        ExitWindowsEx(CType((ExitWindows.EWX_FORCE Or ExitWindows.EWX_POWEROFF), JOBSCHEDULER.ModShutdown.ExitWindows), 0I)
+        ExitWindowsEx(ExitWindows.EWX_FORCE Or ExitWindows.EWX_POWEROFF, 0I)
 
     End Sub
     Public Sub DoRebootForce()
         Call AdjustToken()
-        ExitWindowsEx(CType((ExitWindows.EWX_FORCE Or ExitWindows.EWX_REBOOT), JOBSCHEDULER.ModShutdown.ExitWindows), 0I)
+        ExitWindowsEx(ExitWindows.EWX_FORCE Or ExitWindows.EWX_REBOOT, 0I)
 
     End Sub
     '★
