@@ -35,14 +35,13 @@ Module ModProcess
         ' Does not wait for the program. A start failure, such as a missing job file, raises no
         ' error here but is written to the log.
         Try
-            Dim p As System.Diagnostics.Process
             Dim psi As New System.Diagnostics.ProcessStartInfo()
 
             'ファイル名を指定する
             psi.FileName = sProcName
 
             'アプリケーションを実行する
-            p = System.Diagnostics.Process.Start(psi)
+            System.Diagnostics.Process.Start(psi)
         Catch ex As Exception
             KSPWrite_Master_Log(G_MyLOGLevelNow, "ERROR:EXECPROC:" & sProcName & ":" & ex.Message)
         End Try
@@ -66,7 +65,7 @@ Module ModProcess
         p.StartInfo.FileName = sProcName
         p.StartInfo.Arguments = """" & sArg & """" 'Ex. """c:\abc.xyz"""
 
-        Dim result As Boolean = p.Start()
+        p.Start()
     End Sub
 
     ''' <summary>

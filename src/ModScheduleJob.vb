@@ -53,8 +53,6 @@ Module ModScheduleJob
         ''' Needs a slot number of 1 or more, a non-blank job and a minute of 0 or more.
         ''' </summary>
         Public Function IsValidData() As Boolean
-            Dim bRtn As Boolean = False
-
             If Me.intNo < 1 Then Return False
             If Me.strJob.Trim = "" Then Return False
             If Me.intMinute < 0 Then Return False
